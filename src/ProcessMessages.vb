@@ -129,6 +129,8 @@ Public Class ProcessMessages
         Dim reader As XmlTextReader = New XmlTextReader(fileName)
         ' Stops the reader from fetching any external DTD or entity the file refers to.
         reader.XmlResolver = Nothing
+        ' A file without From is signed with the settings' From, not with an earlier file's.
+        wMain.strUserFrom = ""
 
         Try
             Do While (reader.Read())

@@ -6,7 +6,7 @@ Imports System.Security
 
 
 Public Class SMSMessage
-    Private postURL As String = "https://www.2sms.com/xml/xml.jsp"
+    Private postURL As String = wMain.strPostURL
     Private strUserName As String = ""
     Private strPassWord As String = ""
     Public Function SendMessage(ByVal destination As String, ByVal messageText As String) As String
@@ -75,7 +75,7 @@ Public Class SMSMessage
                     If (xmlReader.Name = "Error") Then
                         Dim errCode As String = ""
                         Dim errReason As String = ""
-                        While Not (xmlReader.Name = "Error" And xmlReader.NodeType = XmlNodeType.Element)
+                        While Not (xmlReader.Name = "Error" And xmlReader.NodeType = XmlNodeType.EndElement)
                             xmlReader.Read()
                             If xmlReader.NodeType = XmlNodeType.Element Then
                                 If (xmlReader.Name = "ErrorCode") Then
@@ -88,7 +88,7 @@ Public Class SMSMessage
                             End If
                         End While
                         If (errCode <> "00") Then
-                            str2SMSServerResponse = xmlReader.Value
+                            str2SMSServerResponse = errReason
                         End If
                     ElseIf (xmlReader.Name = "Result") Then
                         ' Moves onto the text node inside Result, whose value becomes the return
@@ -98,6 +98,8 @@ Public Class SMSMessage
                     End If
                 End If
             Loop
+            ' Closing the reply frees its connection for the next send.
+            xmlReader.Close()
         Catch ex As Exception
             ' Any failure while reading the reply is returned as its exception message.
             str2SMSServerResponse = ex.Message

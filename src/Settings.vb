@@ -58,6 +58,8 @@ Public Class Settings
                             wMain.strTestNumber = reader.ReadString
                         Case "TestMessage"
                             wMain.strTestMessage = reader.ReadString
+                        Case "PostURL"
+                            wMain.strPostURL = reader.ReadString
 
                     End Select
             End Select

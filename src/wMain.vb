@@ -15,6 +15,7 @@ Public Class wMain
     Public strTestStatus As String = ""
     Public strTestNumber As String = ""
     Public strTestMessage As String = ""
+    Public strPostURL As String = "https://www.2sms.com/xml/xml.jsp"
     ''' <summary>
     ''' This is the working directory at startup, which may not be the program's own folder.
     ''' </summary>
@@ -144,6 +145,11 @@ Public Class wMain
         Else
             CloseProgram()
         End If
+    End Sub
+    Private Sub frmMain_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        ' Mouse button pressed, start dragging from the clicked point.
+        myFormDragging = True
+        myPointClicked = New Point(e.X, e.Y)
     End Sub
     Private Sub frmMain_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseUp
         ' Mouse button released, stop dragging.
