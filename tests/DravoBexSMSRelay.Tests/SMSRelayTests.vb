@@ -58,7 +58,7 @@ Public Class SMSRelayTests
     ''' Copies the shipped settings files into the working folder, changes the named elements
     ''' ("Name=Value") and shows the default wMain, as the start does.
     ''' </summary>
-    Private Function StartMain(ByVal ParamArray changes() As String) As wMain
+    Private Sub StartMain(ByVal ParamArray changes() As String)
         Dim shipped As String = AppDomain.CurrentDomain.BaseDirectory
         File.Copy(Path.Combine(shipped, "SMSRelayScreenSettings.XML"), "SMSRelayScreenSettings.XML", True)
         Dim general As XDocument = XDocument.Load(Path.Combine(shipped, "SMSRelayGeneralSettings.XML"))
@@ -69,8 +69,7 @@ Public Class SMSRelayTests
         general.Save("SMSRelayGeneralSettings.XML")
         main = Global.DravoBex.SMSRelay.My.MyProject.Forms.wMain
         main.Show()
-        Return main
-    End Function
+    End Sub
 
     Private Function Lines() As String()
         Return main.lstInformation.Items.Cast(Of String)().ToArray()
