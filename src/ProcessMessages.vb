@@ -129,7 +129,10 @@ Public Class ProcessMessages
         Dim reader As XmlTextReader = New XmlTextReader(fileName)
         ' Stops the reader from fetching any external DTD or entity the file refers to.
         reader.XmlResolver = Nothing
-        ' A file without From is signed with the settings' From, not with an earlier file's.
+        ' Each file starts from empty fields, so a missing Number, Message or From is not taken
+        ' from an earlier file, and a file without From is signed with the settings' From.
+        strMobileNumber = ""
+        strMessageText = ""
         wMain.strUserFrom = ""
 
         Try
@@ -294,10 +297,6 @@ Public Class ProcessMessages
             strFrom = " - From: " & wMain.strUserFrom
         End If
 
-        ' The signature is appended before the checks and the send, and it counts toward the
-        ' length shown. For example, a From of "Office" adds " - From: Office".
-        strMessageText = strMessageText & strFrom
-
         If strMobileNumber = "" Then
 
             'place information to screen if missing mobile 
@@ -314,6 +313,9 @@ Public Class ProcessMessages
             Return 2
         End If
 
+        ' The signature is appended after the blank checks and before the send, and it counts
+        ' toward the length shown. For example, a From of "Office" adds " - From: Office".
+        strMessageText = strMessageText & strFrom
 
         If wMain.strVersionType.ToUpper = "TRIAL" Then TrialVersion()
 

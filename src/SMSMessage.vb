@@ -65,7 +65,7 @@ Public Class SMSMessage
         strWriter.Write(xmlDoc)
         strWriter.Flush()
         strWriter.Close()
-        Dim xmlReader As XmlTextReader
+        Dim xmlReader As XmlTextReader = Nothing
         Try
             xmlReader = New XmlTextReader(request.GetResponse().GetResponseStream)
             ' Stops the reader from fetching external DTDs or entities named in the reply.
@@ -88,7 +88,7 @@ Public Class SMSMessage
                             End If
                         End While
                         If (errCode <> "00") Then
-                            str2SMSServerResponse = errReason
+                            Throw New Exception(errReason)
                         End If
                     ElseIf (xmlReader.Name = "Result") Then
                         ' Moves onto the text node inside Result, whose value becomes the return
@@ -98,12 +98,15 @@ Public Class SMSMessage
                     End If
                 End If
             Loop
-            ' Closing the reply frees its connection for the next send.
-            xmlReader.Close()
         Catch ex As Exception
-            ' Any failure while reading the reply is returned as its exception message.
+            ' An Error reply, or any failure while reading the reply, is handed to the caller as
+            ' its message in wMain.str2SMSServerMessage and thrown on, so the send counts as failed.
             str2SMSServerResponse = ex.Message
             wMain.str2SMSServerMessage = str2SMSServerResponse
+            Throw
+        Finally
+            ' Closing the reply frees its connection for the next send.
+            If xmlReader IsNot Nothing Then xmlReader.Close()
         End Try
         wMain.str2SMSServerMessage = str2SMSServerResponse
         Return str2SMSServerResponse

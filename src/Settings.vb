@@ -32,6 +32,7 @@ Public Class Settings
         ' Stops the reader from fetching any external DTD or entity the file refers to.
         reader.XmlResolver = Nothing
 
+        Try
         Do While (reader.Read())
 
             Select Case reader.NodeType
@@ -66,7 +67,10 @@ Public Class Settings
 
         Loop
 
-        reader.Close()
+        Finally
+            ' Released even when the file is malformed and reading throws.
+            reader.Close()
+        End Try
 
     End Sub
 

@@ -61,12 +61,12 @@ Public Class wMain
         points(17).X = 296 : points(17).Y = 575
         points(18).X = 4 : points(18).Y = 575
         points(19).X = 2 : points(19).Y = 574
-        points(19).X = 1 : points(19).Y = 573
-        points(20).X = 0 : points(20).Y = 571
-        points(21).X = 0 : points(21).Y = 4
-        points(22).X = 1 : points(22).Y = 2
-        points(23).X = 2 : points(23).Y = 1
-        points(24).X = 4 : points(24).Y = 0
+        points(20).X = 1 : points(20).Y = 573
+        points(21).X = 0 : points(21).Y = 571
+        points(22).X = 0 : points(22).Y = 4
+        points(23).X = 1 : points(23).Y = 2
+        points(24).X = 2 : points(24).Y = 1
+        points(0).X = 4 : points(0).Y = 0
         path.AddPolygon(points)
 
         'Make a Region object out of it.

@@ -137,19 +137,22 @@ Public Class SMSRelayTests
         StartMain("TestStatus=TRUE", "PostURL=" & GatewayURL)
         WriteMessage("m1.xml", "<SMS><Number>447700900101</Number><Message>Relay one</Message><From>Office</From></SMS>")
         WriteMessage("m2.xml", "<SMS><Number>447700900102</Number><Message>Relay two</Message></SMS>")
+        ' A third send in a row gets through only when each reply's connection was released.
+        WriteMessage("m3.xml", "<SMS><Number>447700900103</Number><Message>Relay three</Message></SMS>")
         main.btnTestB.PerformClick()
 
         Dim printed As String = GatewayOutput.ToString()
         Assert.Contains("SMS to 447700900101: Relay one - From: Office ** SMSRelay TRIAL_VERSION **", printed)
         Assert.Contains("SMS to 447700900102: Relay two - From: SMSRelay ** SMSRelay TRIAL_VERSION **", printed)
+        Assert.Contains("SMS to 447700900103: Relay three - From: SMSRelay ** SMSRelay TRIAL_VERSION **", printed)
         Assert.Empty(Directory.GetFiles(incoming))
         Dim moved = Directory.GetFiles(sent).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray()
-        Assert.Equal(2, moved.Length)
+        Assert.Equal(3, moved.Length)
         Assert.Matches("^m1_\S+\.Xml$", moved(0))
         Assert.Matches("^m2_\S+\.Xml$", moved(1))
-        Assert.Contains("<<< Messages Found: 2", Lines())
+        Assert.Contains("<<< Messages Found: 3", Lines())
         Assert.Contains("Gateway: Accepted 1 message part(s) for 447700900102", Lines())
-        Assert.Equal(">>> Messages Sent: 2", Lines()(Lines().Length - 2))
+        Assert.Equal(">>> Messages Sent: 3", Lines()(Lines().Length - 2))
     End Sub
 
     <Fact>
@@ -175,9 +178,17 @@ Public Class SMSRelayTests
     <Fact>
     Public Sub GatewayError_ReasonReachesTheLog()
         StartMain("TestStatus=TRUE", "PostURL=" & GatewayURL, "PassWord=wrongpass")
-        WriteMessage("m1.xml", "<SMS><Number>447700900401</Number><Message>Refused</Message></SMS>")
+        For Each name As String In {"m1.xml", "m2.xml", "m3.xml"}
+            WriteMessage(name, "<SMS><Number>447700900401</Number><Message>Refused</Message></SMS>")
+        Next
         main.btnTestB.PerformClick()
-        Assert.Contains("Gateway: Invalid UserID or Password", Lines())
+        ' Each refusal is logged as a failed send, releases its connection and leaves its file.
+        Assert.Equal(3, Lines().Count(Function(l) l = "Gateway: Invalid UserID or Password"))
+        Assert.Equal(3, Lines().Count(Function(l) l = "!!!! Message Sending Failed !!!!"))
+        Assert.DoesNotContain("Status: SENT", Lines())
+        Assert.Contains(">>> Messages Sent: 0", Lines())
+        Assert.Equal(3, Directory.GetFiles(incoming).Length)
+        Assert.Empty(Directory.GetFiles(sent))
         Assert.DoesNotContain("447700900401", GatewayOutput.ToString())
     End Sub
 
@@ -200,6 +211,18 @@ Public Class SMSRelayTests
         Assert.Contains(">>> Messages Sent: 0", log)
         Assert.Equal(5, Directory.GetFiles(incoming).Length)
         Assert.Empty(Directory.GetFiles(sent))
+
+        ' Each file is read afresh, so a missing Number or Message is not taken from the file
+        ' before, and the signature alone does not pass for a text.
+        Dim process As New ProcessMessages
+        File.WriteAllText(Path.Combine(folder, "earlier.xml"), "<SMS><Number>447700900505</Number><Message>Earlier</Message></SMS>")
+        File.WriteAllText(Path.Combine(folder, "nonumber.xml"), "<SMS><Message>No number</Message></SMS>")
+        File.WriteAllText(Path.Combine(folder, "notext.xml"), "<SMS><Number>447700900506</Number></SMS>")
+        process.OpentheXMLMessageFile(Path.Combine(folder, "earlier.xml"))
+        process.OpentheXMLMessageFile(Path.Combine(folder, "nonumber.xml"))
+        Assert.Equal(1, CInt(process.SendSMS()))
+        process.OpentheXMLMessageFile(Path.Combine(folder, "notext.xml"))
+        Assert.Equal(2, CInt(process.SendSMS()))
     End Sub
 
 End Class
