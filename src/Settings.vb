@@ -50,7 +50,7 @@ Public Class Settings
                         Case "From"
                             wMain.strMasterFrom = reader.ReadString
                         Case "Interval"
-                            wMain.strTimerInterval = reader.ReadString
+                            wMain.intTimerInterval = reader.ReadString
                         Case "ScreenStyle"
                             wMain.strScreenStyle = reader.ReadString
                         Case "TestStatus"

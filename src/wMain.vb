@@ -8,7 +8,7 @@ Public Class wMain
     Public strPassWord As String = ""
     Public strMasterFrom As String = ""
     Public strUserFrom As String = ""
-    Public strTimerInterval As Integer = 0
+    Public intTimerInterval As Integer = 0
     Public strScreenStyle As String = ""
     Public strIncomingMessagePath As String = ""
     Public strSentMessagePath As String = ""
@@ -128,7 +128,7 @@ Public Class wMain
                     Else
                         ' The interval is in milliseconds, and Timer rejects values below 1, so
                         ' the loaded interval must be positive.
-                        Me.PollTimer.Interval = strTimerInterval
+                        Me.PollTimer.Interval = intTimerInterval
                         Me.PollTimer.Enabled = True
 
                         InitialSetupOfInformationControl()
