@@ -25,7 +25,6 @@ Public Class ProcessMessages
 
         Dim diFolder As New IO.DirectoryInfo(wMain.strIncomingMessagePath)
         Dim fiFileFull As IO.FileInfo
-        Dim fiFile As IO.FileInfo
 
         Dim ansOpentheXMLMessageFile As Integer
         Dim ansSendSMS As Integer
@@ -35,9 +34,7 @@ Public Class ProcessMessages
         '  Detect only .XML files in Incoming_Messages Folder
 
         For Each fiFileFull In diFolder.GetFiles
-            fiFile = New IO.FileInfo(fiFileFull.FullName)
-
-            If (fiFile.Attributes And FileAttributes.Hidden) = FileAttributes.Hidden Then
+            If (fiFileFull.Attributes And FileAttributes.Hidden) = FileAttributes.Hidden Then
                 'Upon first execution of Services.msc > Logon as Option Local System must untick Allow Service to Interact with Desktop in order for folders to be visible
                 ' Don't detect hidden files, skip them
             Else
@@ -52,9 +49,7 @@ Public Class ProcessMessages
         wMain.lstInformation.SelectedIndex = wMain.lstInformation.Items.Add("<<< Messages Found: " & messCount)
 
         For Each fiFileFull In diFolder.GetFiles
-            fiFile = New IO.FileInfo(fiFileFull.FullName)
-
-            If (fiFile.Attributes And FileAttributes.Hidden) = FileAttributes.Hidden Then
+            If (fiFileFull.Attributes And FileAttributes.Hidden) = FileAttributes.Hidden Then
                 'Upon first execution of Services.msc > Logon as Option Local System must untick Allow Service to Interact with Desktop in order for folders to be visible
                 ' Don't detect hidden files, skip them
             Else

@@ -38,14 +38,13 @@ Public Class wAbout
 
     Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
         Dim sendto As String
-        Dim exp As Exception
         ' The recipient is built from the lowercased title and version, so changing either changes
         ' where feedback goes.
         sendto = "mailto:" & My.Application.Info.Title.ToLower & "-" & wMain.strVersion.ToLower & "-feedback@dravobex.com"
 
         Try
             System.Diagnostics.Process.Start(sendto)
-        Catch exp
+        Catch exp As Exception
             MessageBox.Show("An Unknown Exception Occurred ...", "ERROR:")
         End Try
     End Sub

@@ -83,11 +83,9 @@ Public Class wMain
         License.GetLicense()
         ' Every failure path ends in CloseProgram. That saves size and position only when the
         ' screen settings file exists.
-        Dim booCheck As Boolean = GetSizeAndPosition()
-        If booCheck = True Then
+        If GetSizeAndPosition() = True Then
             Dim mySettings As Settings = New Settings
-            Dim booCheck2 As Boolean = mySettings.CheckGeneralSettingsFileExists(strGeneralSettingsFilename)
-            If booCheck2 = True Then
+            If mySettings.CheckGeneralSettingsFileExists(strGeneralSettingsFilename) = True Then
                 mySettings.LoadOptions(strGeneralSettingsFilename)
                 If strVersionType.ToUpper() = "TRIAL" Then
                     lblTrialVersion.Visible = True
@@ -114,8 +112,7 @@ Public Class wMain
                     Me.btnAbout.Left = 358
                     Me.btnAbout.Top = 573
                 End If
-                Dim booCheck3 As Boolean = mySettings.CheckSettings()
-                If booCheck3 = True Then
+                If mySettings.CheckSettings() = True Then
                     ' Only the text TRUE, in any case, turns on test mode.
                     If strTestStatus.ToUpper = "TRUE" Then
                         Me.btnTestA.Enabled = True
@@ -165,9 +162,8 @@ Public Class wMain
         End If
     End Sub
     Private Function GetSizeAndPosition()
-        Dim strPath As String = strScreenSettingsFilename
-        If System.IO.File.Exists(strPath) = True Then
-            dsSettings.ReadXml(strPath)
+        If System.IO.File.Exists(strScreenSettingsFilename) = True Then
+            dsSettings.ReadXml(strScreenSettingsFilename)
             ' The XML must hold a Settings table with these four columns, and binding pushes the
             ' saved values onto the form.
             Me.DataBindings.Add(New Binding("Height", dsSettings, "Settings.Height"))
@@ -181,8 +177,7 @@ Public Class wMain
         End If
     End Function
     Private Sub SetSizeAndPosition()
-        Dim strPath As String = strScreenSettingsFilename
-        If System.IO.File.Exists(strPath) = True Then
+        If System.IO.File.Exists(strScreenSettingsFilename) = True Then
             ' A window left off screen to the top or left comes back at 20 pixels, and the bound
             ' values carry this into the saved file.
             If Me.Left < 0 Then
@@ -193,7 +188,7 @@ Public Class wMain
             End If
             ' Complete data entry to dataset and write xml file
             Me.DataBindings.Item("Height").BindingManagerBase.EndCurrentEdit()
-            dsSettings.WriteXml(strPath)
+            dsSettings.WriteXml(strScreenSettingsFilename)
         End If
     End Sub
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
