@@ -182,14 +182,14 @@ Public Class ProcessMessages
         strDate = strDate.Replace(" ", "_")
         ' Left drops the last four characters, which are the ".xml" extension, because only such
         ' files reach here.
-        Dim tmpMidString As String = Left(fullPathFile_Dest, Len(fullPathFile_Dest) - 4) & "_" & strDate & ".Xml"
+        Dim strStampedDest As String = Left(fullPathFile_Dest, Len(fullPathFile_Dest) - 4) & "_" & strDate & ".Xml"
 
         ' MoveFile throws if the target already exists, so two same-named files moved within one
         ' second collide.
-        My.Computer.FileSystem.MoveFile(fullPathFile_Source, tmpMidString)
+        My.Computer.FileSystem.MoveFile(fullPathFile_Source, strStampedDest)
 
         wMain.lstInformation.SelectedIndex = wMain.lstInformation.Items.Add("Source: " & fullPathFile_Source)
-        wMain.lstInformation.SelectedIndex = wMain.lstInformation.Items.Add("Dest: " & tmpMidString)
+        wMain.lstInformation.SelectedIndex = wMain.lstInformation.Items.Add("Dest: " & strStampedDest)
         'Move the file to the folder
     End Sub
 

@@ -33,39 +33,39 @@ Public Class Settings
         reader.XmlResolver = Nothing
 
         Try
-        Do While (reader.Read())
+            Do While (reader.Read())
 
-            Select Case reader.NodeType
-                Case XmlNodeType.Element
-                    Select Case reader.Name
+                Select Case reader.NodeType
+                    Case XmlNodeType.Element
+                        Select Case reader.Name
 
-                        Case "UserName"
-                            wMain.strUserName = reader.ReadString
-                        Case "PassWord"
-                            wMain.strPassWord = reader.ReadString
-                        Case "IncomingMessagePath"
-                            wMain.strIncomingMessagePath = reader.ReadString
-                        Case "SentMessagePath"
-                            wMain.strSentMessagePath = reader.ReadString
-                        Case "From"
-                            wMain.strMasterFrom = reader.ReadString
-                        Case "Interval"
-                            wMain.intTimerInterval = reader.ReadString
-                        Case "ScreenStyle"
-                            wMain.strScreenStyle = reader.ReadString
-                        Case "TestStatus"
-                            wMain.strTestStatus = reader.ReadString
-                        Case "TestNumber"
-                            wMain.strTestNumber = reader.ReadString
-                        Case "TestMessage"
-                            wMain.strTestMessage = reader.ReadString
-                        Case "PostURL"
-                            wMain.strPostURL = reader.ReadString
+                            Case "UserName"
+                                wMain.strUserName = reader.ReadString
+                            Case "PassWord"
+                                wMain.strPassWord = reader.ReadString
+                            Case "IncomingMessagePath"
+                                wMain.strIncomingMessagePath = reader.ReadString
+                            Case "SentMessagePath"
+                                wMain.strSentMessagePath = reader.ReadString
+                            Case "From"
+                                wMain.strMasterFrom = reader.ReadString
+                            Case "Interval"
+                                wMain.intTimerInterval = reader.ReadString
+                            Case "ScreenStyle"
+                                wMain.strScreenStyle = reader.ReadString
+                            Case "TestStatus"
+                                wMain.strTestStatus = reader.ReadString
+                            Case "TestNumber"
+                                wMain.strTestNumber = reader.ReadString
+                            Case "TestMessage"
+                                wMain.strTestMessage = reader.ReadString
+                            Case "PostURL"
+                                wMain.strPostURL = reader.ReadString
 
-                    End Select
-            End Select
+                        End Select
+                End Select
 
-        Loop
+            Loop
 
         Finally
             ' Released even when the file is malformed and reading throws.
